@@ -100,6 +100,31 @@ Public Class Program
         ' 把当前语言设置成默认语言
         ClsAppSettings.SaveAppsetting("CultrueInfo", m_CultureName)
     End Sub
+
+    ''' <summary>
+    ''' The text of key in the section's resource, in the current culture, else in the default one.
+    ''' "Not Found" when neither has a text or the section is not registered. Parameters fill {0},
+    ''' {1} ... as String.Format does.
+    ''' </summary>
+    Public Shared Function GetMessage(ByVal key As String, ByVal section As String, ByVal ParamArray parameters() As Object) As String
+        Dim source As TELLEVAN.Context.IMessageSource = Nothing
+        If Not m_ht_Resources Is Nothing Then source = m_ht_Resources(section)
+        If source Is Nothing Then Return "Not Found"
+        Dim strText As String = source.GetMessage(key, g_Culture_Current)
+        If strText Is Nothing And Not g_Culture_Default Is Nothing Then strText = source.GetMessage(key, g_Culture_Default)
+        If strText Is Nothing Then Return "Not Found"
+        If parameters.Length > 0 Then strText = String.Format(strText, parameters)
+        Return strText
+    End Function
+    ''' <summary>
+    ''' Looks the key up in section "BaseSetup", and in section assemblyName where BaseSetup has no
+    ''' text for it.
+    ''' </summary>
+    Public Shared Function GetBaseSetup(ByVal key As String, ByVal assemblyName As String, ByVal ParamArray parameters() As Object) As String
+        Dim strText As String = GetMessage(key, "BaseSetup", parameters)
+        If strText = "Not Found" Then strText = GetMessage(key, assemblyName, parameters)
+        Return strText
+    End Function
 #End Region
 
 #Region " 窗口管理 2009-04-20 "
