@@ -19,7 +19,7 @@ Public Class ClsAppSettings
             Dim node As Xml.XmlNode
             node = xml.SelectSingleNode("configuration/appSettings/add[@key='" & key & "']")
             If Not node Is Nothing Then
-                GetAppsetting = node.Attributes.Item("value").Value
+                GetAppsetting = node.Attributes("value").Value
             Else
                 GetAppsetting = ""
             End If
@@ -41,7 +41,7 @@ Public Class ClsAppSettings
             Dim node As Xml.XmlNode
             node = xml.SelectSingleNode("configuration/appSettings/add[@key='" & key & "']")
             If Not node Is Nothing Then
-                node.Attributes.Item("value").Value = val
+                node.Attributes("value").Value = val
             Else
                 node = xml.CreateElement("add")
 
