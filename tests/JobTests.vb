@@ -46,7 +46,7 @@ Public Class JobTests
         Start()
         Using frm As New FrmTest
             Assert.Equal("Hello, Tom", Program.GetMessage("msg_Hello", "MsgBox", "Tom"))
-            Assert.Equal("Roster 7", Program.GetBaseSetup("bs_Title", "ZhiBan", 7))
+            Assert.Equal("Roster 7", frm.GetBaseSetup("bs_Title", 7))
             Assert.Equal("Test form", frm.GetMessage(FormId))
             Assert.Equal("Hello, Ann", frm.GetMsg("msg_Hello", "Ann"))
             Assert.Equal("From the assembly", frm.GetBaseSetup("txt_AssemblyOnly"))
