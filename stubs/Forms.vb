@@ -1,5 +1,5 @@
-' Stand-in for the company framework's form base classes and menu item (TELLEVAN.Windows.Forms,
-' YCH.Windows.Forms), which no registry serves.
+' Stand-in for the company framework's form base classes, menu item and common variables
+' (TELLEVAN.Windows.Forms, YCH.Windows.Forms, TELLEVAN.CommonClass), which no registry serves.
 Imports System.Reflection
 
 Namespace TELLEVAN.Windows.Forms
