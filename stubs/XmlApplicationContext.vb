@@ -38,10 +38,12 @@ Namespace TELLEVAN.Context.Support
         Implements TELLEVAN.Context.IMessageSource
 
         Private ReadOnly m_doc As New XmlDocument
+        Private ReadOnly m_messageSource As TELLEVAN.Context.IMessageSource
 
         ''' <summary>A relative file name is taken from the program's folder.</summary>
         Public Sub New(ByVal fileName As String)
             m_doc.Load(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, fileName))
+            m_messageSource = GetObject("messageSource")
         End Sub
 
         ''' <summary>The message source defined under id, or Nothing.</summary>
@@ -53,9 +55,8 @@ Namespace TELLEVAN.Context.Support
         End Function
 
         Public Function GetMessage(ByVal key As String, ByVal culture As CultureInfo) As String Implements TELLEVAN.Context.IMessageSource.GetMessage
-            Dim source As TELLEVAN.Context.IMessageSource = GetObject("messageSource")
-            If source Is Nothing Then Return Nothing
-            Return source.GetMessage(key, culture)
+            If m_messageSource Is Nothing Then Return Nothing
+            Return m_messageSource.GetMessage(key, culture)
         End Function
     End Class
 End Namespace
