@@ -6,10 +6,11 @@ Public Class FrmExample
     End Sub
 
     Private Sub FrmExample_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        grdDepartment.DataSource = Program.g_Data.GetDataTable("select ID, Name from sb_Department")
+        Dim departments As DataTable = Program.g_Data.GetDataTable("select ID, Name from sb_Department")
+        grdDepartment.DataSource = departments
         cmbDepartment.ValueMember = "ID"
         cmbDepartment.DisplayMember = "Name"
-        cmbDepartment.DataSource = Program.g_Data.GetDataTable("select ID, Name from sb_Department")
+        cmbDepartment.DataSource = departments
         ResetColumnNames(grdDepartment)
         ResetComboBox(cmbDepartment)
     End Sub
