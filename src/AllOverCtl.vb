@@ -170,7 +170,7 @@ Public Class AllOverCtl
                     End Try
 
                     If Not strip Is Nothing Then
-                        For Each ToolStrip As ToolStripMenuItem In strip.Items
+                        For Each ToolStrip As ToolStripMenuItem In strip.Items.OfType(Of ToolStripMenuItem)()
 
                             AddContextToolStripMenuItem(ToolStrip, formPath, formID, form)
                         Next
@@ -237,7 +237,7 @@ Public Class AllOverCtl
             memo = "右键菜单"
             AddNode(parentPath, strPath, strID, txtZh, txtX, width, ctlType, ctlName, memo)
         End If
-        For Each m As System.Windows.Forms.ToolStripMenuItem In menu.DropDownItems
+        For Each m As System.Windows.Forms.ToolStripMenuItem In menu.DropDownItems.OfType(Of System.Windows.Forms.ToolStripMenuItem)()
             AddContextToolStripMenuItem(m, parentPath, parentID, frm)
         Next
     End Sub
@@ -484,7 +484,7 @@ Public Class AllOverCtl
                     End Try
 
                     If Not strip Is Nothing Then
-                        For Each ToolStrip As ToolStripMenuItem In strip.Items
+                        For Each ToolStrip As ToolStripMenuItem In strip.Items.OfType(Of ToolStripMenuItem)()
                             SetContextToolStripMenuItem(ToolStrip, formID, form)
                         Next
                     End If
@@ -548,11 +548,11 @@ Public Class AllOverCtl
         End If
         If typeName = "MyC1FlexGrid" Then
             Dim tagGrid As C1.Win.C1FlexGrid.C1FlexGrid = DirectCast(ctlParent, C1.Win.C1FlexGrid.C1FlexGrid)
-            Dim dt As DataTable = DirectCast(tagGrid.DataSource, DataTable)
+            Dim dt As DataTable = TryCast(tagGrid.DataSource, DataTable)
 
 
             ' Column captions are applied only when the grid's data source is a DataTable. With no
-            ' data source the grid is left alone.
+            ' data source, or another kind of source, the grid is left alone.
             If dt Is Nothing Then
                 Return
             End If
@@ -612,7 +612,7 @@ Public Class AllOverCtl
                 menu.Text = sID
             End If
         End If
-        For Each m As System.Windows.Forms.ToolStripMenuItem In menu.DropDownItems
+        For Each m As System.Windows.Forms.ToolStripMenuItem In menu.DropDownItems.OfType(Of System.Windows.Forms.ToolStripMenuItem)()
             SetContextToolStripMenuItem(m, parentID, frm)
         Next
     End Sub

@@ -39,7 +39,8 @@ Public Class FrmTest
         Me.mnuCopy = New MenuItem("复制")
         Me.ContextMenu1 = New ContextMenu(New MenuItem() {Me.mnuCopy})
         Me.ContextMenuStrip1 = New ContextMenuStrip With {.Name = "ContextMenuStrip1"}
-        Me.ContextMenuStrip1.Items.Add(New ToolStripMenuItem("粘贴") With {.Name = "tsmPaste"})
+        Me.ContextMenuStrip1.Items.Add(New ToolStripSeparator)
+        Me.ContextMenuStrip1.Items.Add(New ToolStripMenuItem("粘贴", Nothing, New ToolStripSeparator) With {.Name = "tsmPaste"})
         Me.Controls.AddRange(New Control() {Me.Label1, Me.Label2, Me.TextBox1, Me.ComboBox1, Me.ToolBar1, Me.TabControl1, Me.UserControl1})
         Me.ContextMenu = Me.ContextMenu1
         Me.Name = "FrmTest"

@@ -66,7 +66,12 @@ Public Class JobTests
             Assert.Equal("Сохранить", frm.ToolBar1.Buttons(0).Text)
             Assert.Equal("№", frm.Grid1.Cols(0).Caption)
             Assert.Equal("Копировать", frm.mnuCopy.Text)
-            Assert.Equal("Вставить", frm.ContextMenuStrip1.Items(0).Text)
+            Assert.Equal("Вставить", frm.ContextMenuStrip1.Items(1).Text)
+            ' A grid bound to a view is left as it is, and the controls after it are still translated.
+            frm.Grid1.DataSource = Departments().DefaultView
+            frm.UserControl1.Label3.Text = "内部"
+            frm.ResetText()
+            Assert.Equal("Внутри", frm.UserControl1.Label3.Text)
         End Using
     End Sub
 
