@@ -130,9 +130,8 @@ Public Class AllOverDataBase
                 strParentPath = path
                 strNewPath = path & "//Row[@ID='" & strId & "']"
 
-                ' A null text value cannot convert to String here, so the run stops before the
-                ' save.
-                strTxtZh = CStr(dt.Rows(i).Item(txt))
+                ' A null text value gives an empty TextZh.
+                strTxtZh = "" & dt.Rows(i).Item(txt)
                 strTxtX = ""
 
                 AddNode(strParentPath, strNewPath, strId, strTxtZh, strTxtX)

@@ -107,6 +107,7 @@ Public Class JobTests
         Dim doc As XmlDocument = ExtractTable()
         Assert.Equal("sb_Department", Attr(doc, "txt_ZhiBan_dbZhiban_sb_Department"))
         Assert.Equal("财务部", Attr(doc, "txt_ZhiBan_dbZhiban_sb_Department_ID_2"))
+        Assert.Equal("", Attr(doc, "txt_ZhiBan_dbZhiban_sb_Department_ID_3"))
     End Sub
 
     <Fact> Sub Job10_TranslatesGridColumnCaptions()

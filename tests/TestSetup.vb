@@ -12,7 +12,8 @@ Friend Module TestSetup
             Program.g_Data = New TELLEVAN.DataBase.DataBase("Data Source=" & dbFile)
             Program.g_Data.GetDataTable("create table sb_Department (ID integer primary key, Name text, [en-US] text, [ru-RU] text);" &
                 "insert into sb_Department values (1, '办公室', 'Office', null);" &
-                "insert into sb_Department values (2, '财务部', 'Finance', 'Финансы');")
+                "insert into sb_Department values (2, '财务部', 'Finance', 'Финансы');" &
+                "insert into sb_Department values (3, null, null, null);")
         End If
         Program.InitialCultureResources(culture, "zh-CN")
     End Sub
