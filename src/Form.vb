@@ -135,14 +135,14 @@ Partial Public Class Form
             Catch
                 strId = cmb.GetItemText(cmb.Items(i))
             End Try
-            If iid <> "" Then iid &= ","
+            If iid <> "" Then iid &= "','"
             ' Apostrophes are doubled so each value stays one SQL string literal.
             iid &= strId.Replace("'", "''")
         Next
         Dim strSql As String = "select [" & cmb.ValueMember & "],isnull([" & GetCultureName() & "],[" & cmb.DisplayMember & "]) [" & cmb.DisplayMember & "] "
         If GetCultureName() = "zh-CN" Then strSql = "select [" & cmb.ValueMember & "],[" & cmb.DisplayMember & "] "
         ' Values 1 and 2 give "in ('1','2')". An empty list gives "in ('')".
-        strSql &= " from [" & strTableName & "] where [" & cmb.ValueMember & "] in ('" & iid.Replace(",", "','") & "')"
+        strSql &= " from [" & strTableName & "] where [" & cmb.ValueMember & "] in ('" & iid & "')"
         ' strWhere is appended as written, so it must be a complete SQL condition.
         If strWhere <> "" Then
             strSql &= " and " & strWhere
@@ -166,12 +166,12 @@ Partial Public Class Form
             Catch
                 strId = cmb.GetItemText(cmb.Items(i))
             End Try
-            If iid <> "" Then iid &= ","
+            If iid <> "" Then iid &= "','"
             iid &= strId.Replace("'", "''")
         Next
         Dim strSql As String = "select 'x' as  [" & cmb.ValueMember & "],'' as [" & cmb.DisplayMember & "] union select [" & cmb.ValueMember & "],isnull([" & GetCultureName() & "],[" & cmb.DisplayMember & "]) [" & cmb.DisplayMember & "] "
         If GetCultureName() = "zh-CN" Then strSql = "select 'x' as  [" & cmb.ValueMember & "],'' as [" & cmb.DisplayMember & "] union select [" & cmb.ValueMember & "],[" & cmb.DisplayMember & "] "
-        strSql &= " from [" & strTableName & "] where [" & cmb.ValueMember & "] in ('" & iid.Replace(",", "','") & "') "
+        strSql &= " from [" & strTableName & "] where [" & cmb.ValueMember & "] in ('" & iid & "') "
         If strWhere <> "" Then
             strSql &= " and " & strWhere
         End If
