@@ -30,7 +30,7 @@ Public Class AllOverCtl
                 ' and UpdateTime. This gives Load below, and the SelectSingleNode calls on the
                 ' root, an element to find.
                 If Not File.Exists(FileName) Then
-                    Dim strDatetime As String = DateTime.Now.ToString("yyyy-MM-dd hh:mm")
+                    Dim strDatetime As String = DateTime.Now.ToString("yyyy-MM-dd HH:mm")
                     Dim writer As New XmlTextWriter(FileName, Nothing)
                     writer.Formatting = Formatting.Indented
                     writer.Indentation = 4
@@ -325,7 +325,7 @@ Public Class AllOverCtl
                 txtZh = tagGrid.Cols(i).Caption
                 txtX = ""
                 width = ""
-                ctlType = "System.Windows.Forms.ToolBarButton"
+                ctlType = tagGrid.Cols(i).GetType().FullName
                 ctlName = "" & i
                 toolTipZh = ""
                 toolTipX = ""

@@ -27,7 +27,7 @@ Public Class AllOverDataBase
             If m_xmlDoc Is Nothing Then
                 '创建多种语言文件
                 If IO.File.Exists(FileName) = False Then
-                    Dim time As String = System.DateTime.Now.ToString("yyyy-MM-dd hh:mm")
+                    Dim time As String = System.DateTime.Now.ToString("yyyy-MM-dd HH:mm")
                     Dim tw As New XmlTextWriter(AllOverDataBase.FileName, Nothing)
                     tw.Formatting = Formatting.Indented
                     tw.Indentation = 4
