@@ -173,10 +173,9 @@ Public Class Program
         Dim strAsmName As String = frm.AssemblyName
         ' For example, assembly "App", form type "A.B.Frm" and form name "Frm1" give
         ' "txt_App_A_B_Frm_Frm1".
-        Dim frmName As String = "txt_" & strAsmName & "_" & frm.GetType.FullName.Replace(".", "_") & "_" & CType(frm, Control).Name
-        Dim tmpStr As String = ""
+        Dim frmName As String = "txt_" & strAsmName & "_" & frm.GetType.FullName.Replace(".", "_") & "_" & frm.Name
         Try
-            For Each tempControl As Control In CType(frm, Control).Controls
+            For Each tempControl As Control In frm.Controls
                 Dim tempControlType As String = tempControl.GetType.Name
                 Dim tempControlBaseType As String = tempControl.GetType.BaseType.Name
                 If tempControlType = "TabControl" OrElse tempControlBaseType = "UserControl" Then
@@ -189,7 +188,7 @@ Public Class Program
 
             ' Only ru-RU replaces the grid and normal-style fonts.
             If GetCultureName() = "ru-RU" Then
-                CType(c, Control).Font = New Drawing.Font("Microsoft NeoGothic", 9, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                c.Font = New Drawing.Font("Microsoft NeoGothic", 9, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
                 c.Styles.Normal.Font = New Drawing.Font("Microsoft NeoGothic", 9, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
             End If
         Catch ex As Exception
@@ -207,7 +206,7 @@ Public Class Program
             Dim colCount As Integer = c.Cols.Count
             For i As Integer = 0 To colCount - 1
                 ' For example, "txt_App_A_B_Frm_Frm1_grid1_colA".
-                strKey = key & "_" & CType(c, Control).Name & "_" & c.Cols(i).Name
+                strKey = key & "_" & c.Name & "_" & c.Cols(i).Name
                 rtnStr = GetMessage(strKey, assemblyName)
                 ' An empty or "Not Found" lookup keeps the existing caption.
                 If rtnStr <> "" And rtnStr <> "Not Found" Then
