@@ -61,24 +61,23 @@ Partial Public Class Form
     End Sub
     Public Sub ResetColumnNames(ByRef c As MyC1FlexGrid)
         If Not NeedChangeLanguage() Then Exit Sub
-        Dim strAssemblyName, key As String
-        key = ""
+        Dim strFormKey As String
         ' Example: assembly "ZhiBan" and form type "ZhiBan.FrmDuty" named "FrmDuty" give
         ' "txt_ZhiBan_ZhiBan_FrmDuty_FrmDuty". Container, grid and column names are appended after
         ' that.
-        strAssemblyName = "txt_" & AssemblyName & "_" & Me.GetType().FullName.Replace(".", "_") & "_" & Me.Name
+        strFormKey = "txt_" & AssemblyName & "_" & Me.GetType().FullName.Replace(".", "_") & "_" & Me.Name
         Try
             Dim ctl As System.Windows.Forms.Control
             For Each ctl In Me.Controls
-                Dim childControlName As String = ctl.GetType().Name
-                Dim parentName As String = ctl.GetType.BaseType.Name
-                If childControlName = "TabControl" OrElse parentName = "UserControl" Then
+                Dim typeName As String = ctl.GetType().Name
+                Dim typeBase As String = ctl.GetType.BaseType.Name
+                If typeName = "TabControl" OrElse typeBase = "UserControl" Then
                     Dim childCtl As System.Windows.Forms.Control
                     For Each childCtl In ctl.Controls
-                        SetGridInfo(c, childCtl, strAssemblyName & "_" & ctl.Name)
+                        SetGridInfo(c, childCtl, strFormKey & "_" & ctl.Name)
                     Next
                 End If
-                SetGridInfo(c, ctl, strAssemblyName)
+                SetGridInfo(c, ctl, strFormKey)
             Next
 
 
