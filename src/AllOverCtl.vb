@@ -59,7 +59,7 @@ Public Class AllOverCtl
         End Set
     End Property
 
-#Region "帮：设置中文，好设置多国语言->恩,恩#建好1个XML，就是放入你想设置的。。。"
+#Region "记录窗体文本"
     ''' <summary>
     ''' Records the caption of the form and of each control, toolbar button, grid column and context
     ''' menu item under this assembly's node, then saves the file. Existing nodes are updated, not
@@ -170,9 +170,9 @@ Public Class AllOverCtl
                     End Try
 
                     If Not strip Is Nothing Then
-                        For Each ToolStrip As ToolStripMenuItem In strip.Items.OfType(Of ToolStripMenuItem)()
+                        For Each stripItem As ToolStripMenuItem In strip.Items.OfType(Of ToolStripMenuItem)()
 
-                            AddContextToolStripMenuItem(ToolStrip, formPath, formID, form)
+                            AddContextToolStripMenuItem(stripItem, formPath, formID, form)
                         Next
                     End If
 
@@ -420,7 +420,7 @@ Public Class AllOverCtl
     End Sub
 #End Region
 
-#Region "帮：恩，设值.....好继续...的..好...."
+#Region "设置窗体文本"
     ''' <summary>
     ''' Applies translated captions to a form using the same keys GetInfo writes. Any exception is
     ''' shown in a message box, and the controls not yet reached keep their text.
@@ -484,8 +484,8 @@ Public Class AllOverCtl
                     End Try
 
                     If Not strip Is Nothing Then
-                        For Each ToolStrip As ToolStripMenuItem In strip.Items.OfType(Of ToolStripMenuItem)()
-                            SetContextToolStripMenuItem(ToolStrip, formID, form)
+                        For Each stripItem As ToolStripMenuItem In strip.Items.OfType(Of ToolStripMenuItem)()
+                            SetContextToolStripMenuItem(stripItem, formID, form)
                         Next
                     End If
 
